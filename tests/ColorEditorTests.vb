@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Reflection
 
 ''' <summary>One test a job of the editor, each through a real ColorEditor form as the program shows it.</summary>
