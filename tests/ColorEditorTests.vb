@@ -41,6 +41,10 @@ Public Module ColorEditorTests
         Return String.Join(" ", editor.dgColors.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value & "=" & r.Cells(1).Value))
     End Function
 
+    Private Function BesideScratch(name As String) As String
+        Return Path.Combine(Path.GetDirectoryName(Path.GetFullPath(Scratch)), name)
+    End Function
+
     Private Function Title(path As String) As String
         Return "Color Editor [" & path & "]"
     End Function
@@ -120,7 +124,7 @@ Public Module ColorEditorTests
         Check(Not saved.Contains("xmlns:xsi"), "no xsi declaration: " & saved)
         Same(Title(Scratch), editor.Text, "title after save")
         Check(Not editor.DataChanged, "unchanged after save")
-        Dim chosen = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(Scratch)), "saved.xml")
+        Dim chosen = BesideScratch("saved.xml")
         File.Delete(chosen)
         editor.sFileName = Nothing
         Answer(SaveTo(chosen), Reply(DialogResult.Yes))
@@ -130,7 +134,7 @@ Public Module ColorEditorTests
 
     Public Sub SaveAsWritesToTheChosenPath()
         Dim editor = Start(Sample)
-        Dim chosen = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(Scratch)), "saved-as.xml")
+        Dim chosen = BesideScratch("saved-as.xml")
         File.Delete(chosen)
         Answer(SaveTo(chosen), Reply(DialogResult.Yes))
         editor.MenuSaveas.PerformClick()
