@@ -81,7 +81,7 @@ Partial Class ColorEditor
         'MenuExit
         '
         Me.MenuExit.Index = 4
-        Me.MenuExit.Shortcut = System.Windows.Forms.Shortcut.CtrlX
+        Me.MenuExit.Shortcut = System.Windows.Forms.Shortcut.CtrlQ
         Me.MenuExit.Text = "E&xit"
         '
         'MenuItem1

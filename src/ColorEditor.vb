@@ -16,6 +16,10 @@ Public Class ColorEditor
     ''' </summary>
     Public DataChanged As Boolean = False
     ''' <summary>
+    ''' The undo stack's depth at the last load or save, or -1 once undo can no longer return there.
+    ''' </summary>
+    Public SavedUndoCount As Integer = 0
+    ''' <summary>
     ''' One undo or redo entry: a grid cell position and the value to put back into it.
     ''' </summary>
     Public Class StackObject
@@ -73,6 +77,7 @@ Public Class ColorEditor
             sw.Close()
             Text = "Color Editor [" & sFileName & "]"
             DataChanged = False
+            SavedUndoCount = UndoStack.Count
             dgColors.Focus()
         Catch ex As Exception
             MsgBox("Sorry, something went wrong!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Oops!")
@@ -108,8 +113,9 @@ Public Class ColorEditor
             ' Whenever a path was given on the command line, every Open reloads that path and
             ' never shows the dialog.
             Dim args() As String = System.Environment.GetCommandLineArgs()
+            Dim newFileName As String
             If args.Count > 1 Then
-                sFileName = args(1)
+                newFileName = args(1)
             Else
                 Dim [of] As OpenFileDialog = New OpenFileDialog()
                 With [of]
@@ -124,7 +130,7 @@ Public Class ColorEditor
 
                 End With
                 If [of].ShowDialog = DialogResult.OK Then
-                    sFileName = [of].FileName
+                    newFileName = [of].FileName
                 Else
                     ' Clearing the name makes a later Save ask for a path. The data already shown
                     ' stays loaded.
@@ -133,25 +139,31 @@ Public Class ColorEditor
                 End If
             End If
 
-            dsColors = New DataSet("Colors")
-            Dim sr As New StreamReader(sFileName)
+            ' The new data and name replace the ones shown only once the file holds colors, so a
+            ' failed Open leaves the editor as it was.
+            Dim newColors As New DataSet("Colors")
+            Dim sr As New StreamReader(newFileName)
             ColorXML = sr.ReadToEnd
             sr.Close()
             Dim sringR As New StringReader(ColorXML)
             ' With schema inference, each <color name="..."> element becomes a row of table
             ' "color". The attribute becomes column "name" and the element text becomes column
             ' "color_Text". UpdateTableStyle and LookupColor rely on these column names.
-            dsColors.ReadXml(sringR, XmlReadMode.InferSchema)
+            newColors.ReadXml(sringR, XmlReadMode.InferSchema)
 
-            If dsColors.Tables.Count > 0 Then
-                If dsColors.Tables.Contains("color") Then
+            If newColors.Tables.Count > 0 Then
+                If newColors.Tables.Contains("color") Then
+                    dsColors = newColors
+                    sFileName = newFileName
                     dgColors.DataSource = dsColors.Tables("color")
                     tsStatus.Text = dsColors.Tables("color").Rows.Count & " record(s) loaded"
                 Else
                     MsgBox("No colors found")
+                    Exit Sub
                 End If
             Else
                 MsgBox("No colors found")
+                Exit Sub
             End If
             ' Kept so that Open, Exit and closing can commit a pending edit through
             ' EndCurrentEdit.
@@ -163,6 +175,7 @@ Public Class ColorEditor
             ' after a reload.
             UndoStack.Clear()
             RedoStack.Clear()
+            SavedUndoCount = 0
             dgColors.Focus()
 
         Catch ex As Exception
@@ -238,6 +251,7 @@ Public Class ColorEditor
             sw.Close()
             Text = "Color Editor [" & sFileName & "]"
             DataChanged = False
+            SavedUndoCount = UndoStack.Count
             dgColors.Focus()
 
         Catch ex As Exception
@@ -319,9 +333,9 @@ Public Class ColorEditor
                 colorpicker.Color = CType(New ColorConverter().ConvertFromString("#" & Microsoft.VisualBasic.Right(origColor, 6)), Color)
 
                 ' Keeps the two digits after "#" as the alpha so that picking a new RGB leaves the
-                ' transparency unchanged. "#80bebebe" keeps "80". This expects the value to be at
-                ' least three characters long.
-                Dim alpha As String = origColor.ToString.Substring(1, 2)
+                ' transparency unchanged. "#80bebebe" keeps "80". A six-digit "#rrggbb" has no alpha
+                ' and counts as opaque "ff".
+                Dim alpha As String = If(Len(origColor) > 7, origColor.ToString.Substring(1, 2), "ff")
 
                 If colorpicker.ShowDialog() = DialogResult.OK Then
                     DataChanged = True
@@ -331,6 +345,7 @@ Public Class ColorEditor
                     Stack.rowIndex = e.RowIndex
                     Stack.colIndex = e.ColumnIndex
                     Stack.value = dgColors.CurrentCell.Value
+                    If UndoStack.Count < SavedUndoCount Then SavedUndoCount = -1
                     UndoStack.Push(Stack)
                     mnuUndo.Enabled = True
 
@@ -419,13 +434,13 @@ Public Class ColorEditor
                 dgColors.Rows(Stack.rowIndex).Cells(Stack.colIndex).Value = Stack.value
                 Stack.value = tmpVal
                 RedoStack.Push(Stack)
-                ' Once the undo stack is empty, the data counts as unchanged and the title marker
-                ' is removed.
                 If UndoStack.Count = 0 Then
                     mnuUndo.Enabled = False
-                    DataChanged = False
-                    Text = Replace(Text, " *", "")
                 End If
+                ' Once undo is back where it was at the last load or save, the data counts as
+                ' unchanged and the title marker is removed.
+                DataChanged = UndoStack.Count <> SavedUndoCount
+                Text = Replace(Text, " *", "") & If(DataChanged, " *", "")
                 mnuRedo.Enabled = True
             End If
         Catch ex As Exception

@@ -11,6 +11,7 @@ Public Module ColorEditorTests
     <color name=""navy"">#ff000080</color>
     <color name=""red"">#ff112233</color>
     <color name=""it's"">#ff010203</color>
+    <color name=""plain"">#123456</color>
 </resources>"
 
     ''' <summary>Writes the scratch file, then shows the editor, whose Load opens it.</summary>
@@ -52,10 +53,10 @@ Public Module ColorEditorTests
     Public Sub StartsOnTheFileGivenOnTheCommandLine()
         Dim editor = Start(Sample)
         Same(Title(Scratch), editor.Text, "title")
-        Same("primary=#ff3f51b5 accent=#80ffff00 link=@color/accent navy=#ff000080 red=#ff112233 it's=#ff010203", Grid(editor), "grid")
+        Same("primary=#ff3f51b5 accent=#80ffff00 link=@color/accent navy=#ff000080 red=#ff112233 it's=#ff010203 plain=#123456", Grid(editor), "grid")
         Same("Name", editor.dgColors.Columns(0).HeaderText, "first header")
         Same("Color", editor.dgColors.Columns(1).HeaderText, "second header")
-        Same("6 record(s) loaded", editor.tsStatus.Text, "status")
+        Same("7 record(s) loaded", editor.tsStatus.Text, "status")
         Check(editor.UndoStack.Count = 0 AndAlso editor.RedoStack.Count = 0, "undo and redo start empty")
     End Sub
 
@@ -75,12 +76,14 @@ Public Module ColorEditorTests
             Answer(Reply(DialogResult.OK))
             editor.MenuOpen.PerformClick()
             Same("No colors found", Shown.Last, noColors)
+            Same("#ff000000", editor.LookupColor("@color/only"), "the data shown stays loaded after " & noColors)
         Next
         File.WriteAllText(Scratch, "not xml")
         Answer(Reply(DialogResult.OK))
         editor.MenuOpen.PerformClick()
         Same("Sorry, something went wrong!", Shown.Last, "a file that is not XML")
         Same("only=#ff000000", Grid(editor), "the program goes on with the data shown")
+        Same("#ff000000", editor.LookupColor("@color/only"), "and with it loaded")
     End Sub
 
     Public Sub ClickingAColourCellPicksANewColourAndKeepsTheAlpha()
@@ -89,8 +92,8 @@ Public Module ColorEditorTests
         Edit(editor, 2, Color.FromArgb(&H12, &HAB, &HCD))
         Same("#8012abcd", Cell(editor, 2), "a reference takes the alpha of the colour it resolves to")
         Same("@color/accent", DirectCast(editor.UndoStack.Peek(), ColorEditor.StackObject).value, "the undo entry")
-        Edit(editor, 3, Color.Red)
-        Same("#ffff0000", Cell(editor, 3), "a plain colour")
+        Edit(editor, 6, Color.Red)
+        Same("#ffff0000", Cell(editor, 6), "a colour without alpha stays opaque")
         Same(Title(Scratch) & " *", editor.Text, "one marker in the title")
         Check(editor.DataChanged AndAlso editor.UndoStack.Count = 2, "changed, two undo entries")
     End Sub
@@ -112,6 +115,14 @@ Public Module ColorEditorTests
         Check(editor.DataChanged, "changed after redo")
         editor.mnuUndo.PerformClick()
         Same("#ff3f51b5", Cell(editor, 0), "undo after redo")
+        Edit(editor, 0, Color.Red)
+        editor.MenuSave.PerformClick()
+        editor.mnuUndo.PerformClick()
+        Check(editor.DataChanged AndAlso editor.Text.EndsWith(" *"), "undo past a save leaves changes to save")
+        Edit(editor, 3, Color.Lime)
+        Edit(editor, 3, Color.Blue)
+        editor.mnuUndo.PerformClick()
+        Check(editor.DataChanged, "the saved data is not back after undoing other edits")
     End Sub
 
     Public Sub SaveWritesTheFileAndAsksForANameWhenNoneIsKnown()
@@ -152,6 +163,12 @@ Public Module ColorEditorTests
         editor.Close()
         Check(editor.Visible, "No to closing keeps the window open")
         editor.mnuUndo.PerformClick()
+        editor.dgColors.CurrentCell = editor.dgColors.Rows(0).Cells(0)
+        editor.dgColors.BeginEdit(True)
+        Dim key = Keys.Control Or Keys.X
+        GetType(Control).GetMethod("ProcessCmdKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(editor.dgColors.EditingControl, {Message.Create(editor.dgColors.EditingControl.Handle, &H100, New IntPtr(Keys.X), IntPtr.Zero), key})
+        Check(Not editor.IsDisposed, "the cut key in a cell being edited does not exit")
+        editor.dgColors.CancelEdit()
         editor.MenuExit.PerformClick()
         Check(editor.IsDisposed, "with no changes Exit closes without asking")
     End Sub
