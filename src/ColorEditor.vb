@@ -327,6 +327,7 @@ Public Class ColorEditor
                         origColor = dgColors.CurrentCell.Value
                     End If
                 End If
+                If Len(origColor) = 4 Or Len(origColor) = 5 Then origColor = "#" & String.Concat(Mid(origColor, 2).Select(Function(d) d & d))
 
                 ' Only the last six hex digits (RGB) go to the picker, since ColorDialog has no
                 ' alpha. For example, "#80bebebe" is shown as "#bebebe".
@@ -388,6 +389,12 @@ Public Class ColorEditor
         Try
             Dim rIdx As Integer = e.RowIndex
             Dim cIdx As Integer = e.ColumnIndex
+            ' A value typed into the grid is a change that undo cannot take back.
+            If dgColors.IsCurrentCellInEditMode Then
+                SavedUndoCount = -1
+                DataChanged = True
+                Text = Replace(Text, " *", "") & " *"
+            End If
             If e.RowIndex <> -1 And e.ColumnIndex = 1 Then
                 ApplyColor(rIdx, cIdx, dgColors.Rows(rIdx).Cells(cIdx).Value)
                 dgColors.CurrentCell = dgColors.Rows(rIdx).Cells(0)
@@ -405,6 +412,8 @@ Public Class ColorEditor
         If InStr(clr, "@color/") > 0 Then
             clr = LookupColor(clr)
         End If
+        ' Android's short forms "#rgb" and "#argb" stand for each digit written twice.
+        If Len(clr) = 4 Or Len(clr) = 5 Then clr = "#" & String.Concat(Mid(clr, 2).Select(Function(d) d & d))
         Dim CC As New ColorConverter()
         Dim color As Color = CType(CC.ConvertFromString("#" & Microsoft.VisualBasic.Right(clr, 6)), Color)
         ' Picks a readable text color over the swatch. Text is black only when brightness is above

@@ -12,6 +12,7 @@ Public Module ColorEditorTests
     <color name=""red"">#ff112233</color>
     <color name=""it's"">#ff010203</color>
     <color name=""plain"">#123456</color>
+    <color name=""short"">#8fc0</color>
 </resources>"
 
     ''' <summary>Writes the scratch file, then shows the editor, whose Load opens it.</summary>
@@ -53,10 +54,10 @@ Public Module ColorEditorTests
     Public Sub StartsOnTheFileGivenOnTheCommandLine()
         Dim editor = Start(Sample)
         Same(Title(Scratch), editor.Text, "title")
-        Same("primary=#ff3f51b5 accent=#80ffff00 link=@color/accent navy=#ff000080 red=#ff112233 it's=#ff010203 plain=#123456", Grid(editor), "grid")
+        Same("primary=#ff3f51b5 accent=#80ffff00 link=@color/accent navy=#ff000080 red=#ff112233 it's=#ff010203 plain=#123456 short=#8fc0", Grid(editor), "grid")
         Same("Name", editor.dgColors.Columns(0).HeaderText, "first header")
         Same("Color", editor.dgColors.Columns(1).HeaderText, "second header")
-        Same("7 record(s) loaded", editor.tsStatus.Text, "status")
+        Same("8 record(s) loaded", editor.tsStatus.Text, "status")
         Check(editor.UndoStack.Count = 0 AndAlso editor.RedoStack.Count = 0, "undo and redo start empty")
     End Sub
 
@@ -94,8 +95,10 @@ Public Module ColorEditorTests
         Same("@color/accent", DirectCast(editor.UndoStack.Peek(), ColorEditor.StackObject).value, "the undo entry")
         Edit(editor, 6, Color.Red)
         Same("#ffff0000", Cell(editor, 6), "a colour without alpha stays opaque")
+        Edit(editor, 7, Color.Red)
+        Same("#88ff0000", Cell(editor, 7), "a short colour keeps its alpha")
         Same(Title(Scratch) & " *", editor.Text, "one marker in the title")
-        Check(editor.DataChanged AndAlso editor.UndoStack.Count = 2, "changed, two undo entries")
+        Check(editor.DataChanged AndAlso editor.UndoStack.Count = 3, "changed, three undo entries")
     End Sub
 
     Public Sub UndoAndRedoPutValuesBackAndForth()
@@ -163,14 +166,24 @@ Public Module ColorEditorTests
         editor.Close()
         Check(editor.Visible, "No to closing keeps the window open")
         editor.mnuUndo.PerformClick()
+        editor.MenuExit.PerformClick()
+        Check(editor.IsDisposed, "with no changes Exit closes without asking")
+        editor = Start(Sample)
         editor.dgColors.CurrentCell = editor.dgColors.Rows(0).Cells(0)
         editor.dgColors.BeginEdit(True)
         Dim key = Keys.Control Or Keys.X
         GetType(Control).GetMethod("ProcessCmdKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(editor.dgColors.EditingControl, {Message.Create(editor.dgColors.EditingControl.Handle, &H100, New IntPtr(Keys.X), IntPtr.Zero), key})
         Check(Not editor.IsDisposed, "the cut key in a cell being edited does not exit")
-        editor.dgColors.CancelEdit()
+        editor.dgColors.EditingControl.Text = "renamed"
+        editor.dgColors.EndEdit()
+        Answer(Reply(DialogResult.No))
         editor.MenuExit.PerformClick()
-        Check(editor.IsDisposed, "with no changes Exit closes without asking")
+        Check(editor.Visible, "a typed name is a change that Exit asks about")
+        Edit(editor, 3, Color.Red)
+        editor.mnuUndo.PerformClick()
+        Answer(Reply(DialogResult.No))
+        editor.MenuExit.PerformClick()
+        Check(editor.Visible, "and stays one after a pick is undone")
     End Sub
 
     Public Sub AboutNamesTheProgram()
@@ -188,6 +201,7 @@ Public Module ColorEditorTests
         Same(Color.Yellow.ToArgb(), rows(2).Cells(1).Style.BackColor.ToArgb(), "a reference")
         Same(Color.Black, rows(2).Cells(1).Style.ForeColor, "text on yellow")
         Same(Color.White, rows(3).Cells(1).Style.ForeColor, "text on navy")
+        Same(&HFFFFCC00, rows(7).Cells(1).Style.BackColor.ToArgb(), "a short colour")
     End Sub
 
     Public Sub LookupColorPrefersTheFileThenThePalette()

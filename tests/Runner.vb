@@ -107,7 +107,13 @@ Module Runner
                         End Sub))
                 Else
                     Unexpected.Add(text)
-                    f.DialogResult = DialogResult.Cancel
+                    If Unexpected.Count > 20 Then
+                        Console.WriteLine("FAIL: a dialog keeps opening: " & text)
+                        Environment.Exit(1)
+                    End If
+                    ' Cancelled once this tick is over, so that a dialog that the cancel itself
+                    ' opens is seen too.
+                    f.BeginInvoke(New MethodInvoker(Sub() f.DialogResult = DialogResult.Cancel))
                     Handled.Clear() ' a dialog left open behind this one is cancelled next
                 End If
             End If
