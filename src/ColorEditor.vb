@@ -321,7 +321,7 @@ Public Class ColorEditor
                 Dim origColor As String = "#00000000"
 
                 If Len(Trim(dgColors.CurrentCell.Value)) > 0 Then
-                    If InStr(dgColors.CurrentCell.Value, "@color/") > 0 Then
+                    If InStr(dgColors.CurrentCell.Value, "color/") > 0 Then
                         origColor = LookupColor(dgColors.CurrentCell.Value)
                     Else
                         origColor = dgColors.CurrentCell.Value
@@ -409,7 +409,7 @@ Public Class ColorEditor
         Dim style As New DataGridViewCellStyle
 
         
-        If InStr(clr, "@color/") > 0 Then
+        If InStr(clr, "color/") > 0 Then
             clr = LookupColor(clr)
         End If
         ' Android's short forms "#rgb" and "#argb" stand for each digit written twice.
@@ -524,7 +524,8 @@ Public Class ColorEditor
         ' Strips the "@color/" prefix and doubles any single quote, because the name goes into a
         ' DataTable.Select filter where a quote ends the string literal. The first matching row in
         ' the file wins. Only if no row matches is the standard palette checked, and any name
-        ' found in neither resolves to "#00000000".
+        ' found in neither resolves to "#00000000". A framework reference "@android:color/name"
+        ' matches no row, so it is read from the palette.
         Dim dr As DataRow() = dsColors.Tables("color").Select("name = '" & Replace(Replace(key, "@color/", ""), "'", "''") & "'")
 
         If dr.Count > 0 Then
@@ -532,8 +533,8 @@ Public Class ColorEditor
         Else
             ' Collection keys compare without regard to case, so "@color/White" also finds "white"
             ' here.
-            If stdColors.Contains(Replace(key, "@color/", "")) Then
-                Return stdColors.Item(Replace(key, "@color/", "")).ToString
+            If stdColors.Contains(Replace(Replace(key, "@android:color/", ""), "@color/", "")) Then
+                Return stdColors.Item(Replace(Replace(key, "@android:color/", ""), "@color/", "")).ToString
             Else
                 Return stdColors.Item("transparent")
             End If

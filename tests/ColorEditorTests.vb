@@ -13,6 +13,7 @@ Public Module ColorEditorTests
     <color name=""it's"">#ff010203</color>
     <color name=""plain"">#123456</color>
     <color name=""short"">#8fc0</color>
+    <color name=""framework"">@android:color/darker_gray</color>
 </resources>"
 
     ''' <summary>Writes the scratch file, then shows the editor, whose Load opens it.</summary>
@@ -54,10 +55,10 @@ Public Module ColorEditorTests
     Public Sub StartsOnTheFileGivenOnTheCommandLine()
         Dim editor = Start(Sample)
         Same(Title(Scratch), editor.Text, "title")
-        Same("primary=#ff3f51b5 accent=#80ffff00 link=@color/accent navy=#ff000080 red=#ff112233 it's=#ff010203 plain=#123456 short=#8fc0", Grid(editor), "grid")
+        Same("primary=#ff3f51b5 accent=#80ffff00 link=@color/accent navy=#ff000080 red=#ff112233 it's=#ff010203 plain=#123456 short=#8fc0 framework=@android:color/darker_gray", Grid(editor), "grid")
         Same("Name", editor.dgColors.Columns(0).HeaderText, "first header")
         Same("Color", editor.dgColors.Columns(1).HeaderText, "second header")
-        Same("8 record(s) loaded", editor.tsStatus.Text, "status")
+        Same("9 record(s) loaded", editor.tsStatus.Text, "status")
         Check(editor.UndoStack.Count = 0 AndAlso editor.RedoStack.Count = 0, "undo and redo start empty")
     End Sub
 
@@ -97,8 +98,10 @@ Public Module ColorEditorTests
         Same("#ffff0000", Cell(editor, 6), "a colour without alpha stays opaque")
         Edit(editor, 7, Color.Red)
         Same("#88ff0000", Cell(editor, 7), "a short colour keeps its alpha")
+        Edit(editor, 8, Color.Red)
+        Same("#ffff0000", Cell(editor, 8), "a framework reference takes the alpha of its palette colour")
         Same(Title(Scratch) & " *", editor.Text, "one marker in the title")
-        Check(editor.DataChanged AndAlso editor.UndoStack.Count = 3, "changed, three undo entries")
+        Check(editor.DataChanged AndAlso editor.UndoStack.Count = 4, "changed, four undo entries")
     End Sub
 
     Public Sub UndoAndRedoPutValuesBackAndForth()
@@ -202,12 +205,14 @@ Public Module ColorEditorTests
         Same(Color.Black, rows(2).Cells(1).Style.ForeColor, "text on yellow")
         Same(Color.White, rows(3).Cells(1).Style.ForeColor, "text on navy")
         Same(&HFFFFCC00, rows(7).Cells(1).Style.BackColor.ToArgb(), "a short colour")
+        Same(&HFFAAAAAA, rows(8).Cells(1).Style.BackColor.ToArgb(), "a framework reference")
     End Sub
 
     Public Sub LookupColorPrefersTheFileThenThePalette()
         Dim editor = Start(Sample)
         Same("#ff112233", editor.LookupColor("@color/red"), "a name in the file")
         Same("#ffffffff", editor.LookupColor("@color/White"), "a palette name in another case")
+        Same("#ffff0000", editor.LookupColor("@android:color/red"), "a framework reference reads the palette, not the file")
         Same("#00000000", editor.LookupColor("@color/nosuch"), "an unknown name")
         Same("#ff010203", editor.LookupColor("@color/it's"), "a name with a quote")
     End Sub
