@@ -327,7 +327,7 @@ Public Class ColorEditor
                         origColor = dgColors.CurrentCell.Value
                     End If
                 End If
-                If Len(origColor) = 4 Or Len(origColor) = 5 Then origColor = "#" & String.Concat(Mid(origColor, 2).Select(Function(d) d & d))
+                origColor = ExpandShortForm(origColor)
 
                 ' Only the last six hex digits (RGB) go to the picker, since ColorDialog has no
                 ' alpha. For example, "#80bebebe" is shown as "#bebebe".
@@ -412,8 +412,7 @@ Public Class ColorEditor
         If InStr(clr, "color/") > 0 Then
             clr = LookupColor(clr)
         End If
-        ' Android's short forms "#rgb" and "#argb" stand for each digit written twice.
-        If Len(clr) = 4 Or Len(clr) = 5 Then clr = "#" & String.Concat(Mid(clr, 2).Select(Function(d) d & d))
+        clr = ExpandShortForm(clr)
         Dim CC As New ColorConverter()
         Dim color As Color = CType(CC.ConvertFromString("#" & Microsoft.VisualBasic.Right(clr, 6)), Color)
         ' Picks a readable text color over the swatch. Text is black only when brightness is above
@@ -432,6 +431,14 @@ Public Class ColorEditor
         style.BackColor = color
         dgColors.Rows(r).Cells(c).Style.ApplyStyle(style)
     End Sub
+
+    ''' <summary>
+    ''' Android's short forms "#rgb" and "#argb" stand for each digit written twice.
+    ''' </summary>
+    Private Function ExpandShortForm(ByVal clr As String) As String
+        If Len(clr) = 4 Or Len(clr) = 5 Then Return "#" & String.Concat(Mid(clr, 2).Select(Function(d) d & d))
+        Return clr
+    End Function
 
     Private Sub mnuUndo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUndo.Click
         Try
