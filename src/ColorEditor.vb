@@ -145,11 +145,11 @@ Public Class ColorEditor
             Dim sr As New StreamReader(newFileName)
             ColorXML = sr.ReadToEnd
             sr.Close()
-            Dim sringR As New StringReader(ColorXML)
+            Dim stringReader As New StringReader(ColorXML)
             ' With schema inference, each <color name="..."> element becomes a row of table
             ' "color". The attribute becomes column "name" and the element text becomes column
             ' "color_Text". UpdateTableStyle and LookupColor rely on these column names.
-            newColors.ReadXml(sringR, XmlReadMode.InferSchema)
+            newColors.ReadXml(stringReader, XmlReadMode.InferSchema)
 
             If newColors.Tables.Count > 0 Then
                 If newColors.Tables.Contains("color") Then
