@@ -117,8 +117,8 @@ Public Class ColorEditor
             If args.Count > 1 Then
                 newFileName = args(1)
             Else
-                Dim [of] As OpenFileDialog = New OpenFileDialog()
-                With [of]
+                Dim ofd As OpenFileDialog = New OpenFileDialog()
+                With ofd
                     .AddExtension = True
                     .CheckFileExists = False
                     .CheckPathExists = True
@@ -129,8 +129,8 @@ Public Class ColorEditor
                     .Filter = "Color Configuration Files (*.xml)|*.xml|All Files (*.*)|*.*"
 
                 End With
-                If [of].ShowDialog = DialogResult.OK Then
-                    newFileName = [of].FileName
+                If ofd.ShowDialog = DialogResult.OK Then
+                    newFileName = ofd.FileName
                 Else
                     ' Clearing the name makes a later Save ask for a path. The data already shown
                     ' stays loaded.
