@@ -342,12 +342,12 @@ Public Class ColorEditor
                     DataChanged = True
                     ' Records the value from before the change and pushes it before the cell is
                     ' overwritten. Undo depends on this order.
-                    Dim Stack As New StackObject
-                    Stack.rowIndex = e.RowIndex
-                    Stack.colIndex = e.ColumnIndex
-                    Stack.value = dgColors.CurrentCell.Value
+                    Dim entry As New StackObject
+                    entry.rowIndex = e.RowIndex
+                    entry.colIndex = e.ColumnIndex
+                    entry.value = dgColors.CurrentCell.Value
                     If UndoStack.Count < SavedUndoCount Then SavedUndoCount = -1
-                    UndoStack.Push(Stack)
+                    UndoStack.Push(entry)
                     mnuUndo.Enabled = True
 
                     ' ToArgb formatted as X8 gives "0xAARRGGBB" with the picker's alpha always FF.
@@ -443,13 +443,13 @@ Public Class ColorEditor
     Private Sub mnuUndo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUndo.Click
         Try
             If UndoStack.Count > 0 Then
-                Dim Stack As StackObject = UndoStack.Pop
+                Dim entry As StackObject = UndoStack.Pop
                 ' Swaps the stored value with the cell's current value, so the same entry, moved
                 ' to the redo stack, can restore what undo replaced.
-                Dim tmpVal As String = dgColors.Rows(Stack.rowIndex).Cells(Stack.colIndex).Value
-                dgColors.Rows(Stack.rowIndex).Cells(Stack.colIndex).Value = Stack.value
-                Stack.value = tmpVal
-                RedoStack.Push(Stack)
+                Dim tmpVal As String = dgColors.Rows(entry.rowIndex).Cells(entry.colIndex).Value
+                dgColors.Rows(entry.rowIndex).Cells(entry.colIndex).Value = entry.value
+                entry.value = tmpVal
+                RedoStack.Push(entry)
                 If UndoStack.Count = 0 Then
                     mnuUndo.Enabled = False
                 End If
@@ -467,11 +467,11 @@ Public Class ColorEditor
     Private Sub mnuRedo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRedo.Click
         Try
             If RedoStack.Count > 0 Then
-                Dim Stack As StackObject = RedoStack.Pop
-                Dim tmpVal As String = dgColors.Rows(Stack.rowIndex).Cells(Stack.colIndex).Value
-                dgColors.Rows(Stack.rowIndex).Cells(Stack.colIndex).Value = Stack.value
-                Stack.value = tmpVal
-                UndoStack.Push(Stack)
+                Dim entry As StackObject = RedoStack.Pop
+                Dim tmpVal As String = dgColors.Rows(entry.rowIndex).Cells(entry.colIndex).Value
+                dgColors.Rows(entry.rowIndex).Cells(entry.colIndex).Value = entry.value
+                entry.value = tmpVal
+                UndoStack.Push(entry)
                 mnuUndo.Enabled = True
 
                 If RedoStack.Count = 0 Then
