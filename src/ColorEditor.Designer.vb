@@ -28,7 +28,7 @@ Partial Class ColorEditor
         Me.MenuSaveas = New System.Windows.Forms.MenuItem()
         Me.MenuItem2 = New System.Windows.Forms.MenuItem()
         Me.MenuExit = New System.Windows.Forms.MenuItem()
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem()
+        Me.MenuEdit = New System.Windows.Forms.MenuItem()
         Me.mnuUndo = New System.Windows.Forms.MenuItem()
         Me.mnuRedo = New System.Windows.Forms.MenuItem()
         Me.MenuHelp = New System.Windows.Forms.MenuItem()
@@ -47,7 +47,7 @@ Partial Class ColorEditor
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuFile, Me.MenuItem1, Me.MenuHelp})
+        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuFile, Me.MenuEdit, Me.MenuHelp})
         '
         'MenuFile
         '
@@ -84,11 +84,11 @@ Partial Class ColorEditor
         Me.MenuExit.Shortcut = System.Windows.Forms.Shortcut.CtrlQ
         Me.MenuExit.Text = "E&xit"
         '
-        'MenuItem1
+        'MenuEdit
         '
-        Me.MenuItem1.Index = 1
-        Me.MenuItem1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuUndo, Me.mnuRedo})
-        Me.MenuItem1.Text = "&Edit"
+        Me.MenuEdit.Index = 1
+        Me.MenuEdit.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuUndo, Me.mnuRedo})
+        Me.MenuEdit.Text = "&Edit"
         '
         'mnuUndo
         '
@@ -199,7 +199,7 @@ Partial Class ColorEditor
     Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
     Friend WithEvents tsStatus As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents dgColors As System.Windows.Forms.DataGridView
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuEdit As System.Windows.Forms.MenuItem
     Friend WithEvents mnuUndo As System.Windows.Forms.MenuItem
     Friend WithEvents mnuRedo As System.Windows.Forms.MenuItem
     Friend WithEvents MenuRemove As System.Windows.Forms.MenuItem
