@@ -95,13 +95,6 @@ Public Class ColorEditor
         Catch ex As NoNullAllowedException
         End Try
         Try
-            Dim xmlString As String
-            If IsNothing(dsColors) Then
-                xmlString = Nothing
-            Else
-                xmlString = dsColors.GetXml
-            End If
-
             If DataChanged Then
                 Dim result As Integer = MessageBox.Show("Data has been changed. Do you want to continue without saving?", _
                 Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
@@ -193,15 +186,6 @@ Public Class ColorEditor
         Catch ex As NoNullAllowedException
         End Try
         Try
-
-            Dim xmlString As String
-            If IsNothing(dsColors) Then
-                xmlString = Nothing
-            Else
-                xmlString = dsColors.GetXml
-            End If
-
-
             If DataChanged Then
                 Dim result As Integer = MessageBox.Show("Data has been changed. Do you want to exit without saving?", _
                 Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
@@ -269,14 +253,6 @@ Public Class ColorEditor
         Catch ex As NoNullAllowedException
         End Try
         Try
-            Dim xmlString As String
-            If IsNothing(dsColors) Then
-                xmlString = Nothing
-            Else
-                xmlString = dsColors.GetXml
-            End If
-
-
             If DataChanged Then
                 Dim result As Integer = MessageBox.Show("Data has been changed. Do you want to exit without saving?", _
                 Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
