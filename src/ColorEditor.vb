@@ -363,8 +363,6 @@ Public Class ColorEditor
 
     Private Sub dgColors_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgColors.CellValueChanged
         Try
-            Dim rIdx As Integer = e.RowIndex
-            Dim cIdx As Integer = e.ColumnIndex
             ' A value typed into the grid is a change that undo cannot take back.
             If dgColors.IsCurrentCellInEditMode Then
                 SavedUndoCount = -1
@@ -372,8 +370,8 @@ Public Class ColorEditor
                 Text = Replace(Text, " *", "") & " *"
             End If
             If e.RowIndex <> -1 And e.ColumnIndex = 1 Then
-                ApplyColor(rIdx, cIdx, dgColors.Rows(rIdx).Cells(cIdx).Value)
-                dgColors.CurrentCell = dgColors.Rows(rIdx).Cells(0)
+                ApplyColor(e.RowIndex, e.ColumnIndex, dgColors.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
+                dgColors.CurrentCell = dgColors.Rows(e.RowIndex).Cells(0)
             End If
         Catch ex As Exception
             MsgBox("Sorry, something went wrong!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Oops!")
@@ -389,8 +387,7 @@ Public Class ColorEditor
             clr = LookupColor(clr)
         End If
         clr = ExpandShortForm(clr)
-        Dim CC As New ColorConverter()
-        Dim color As Color = CType(CC.ConvertFromString("#" & Microsoft.VisualBasic.Right(clr, 6)), Color)
+        Dim color As Color = CType(New ColorConverter().ConvertFromString("#" & Microsoft.VisualBasic.Right(clr, 6)), Color)
         ' Picks a readable text color over the swatch. Text is black only when brightness is above
         ' 0.3 and some channel is above 200, otherwise white. Yellow "#ffff00" (brightness 0.5, R
         ' 255) gets black; navy "#000080" (brightness about 0.25) gets white.
