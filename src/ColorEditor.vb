@@ -312,7 +312,7 @@ Public Class ColorEditor
                 ' Keeps the two digits after "#" as the alpha so that picking a new RGB leaves the
                 ' transparency unchanged. "#80bebebe" keeps "80". A six-digit "#rrggbb" has no alpha
                 ' and counts as opaque "ff".
-                Dim alpha As String = If(Len(origColor) > 7, origColor.ToString.Substring(1, 2), "ff")
+                Dim alpha As String = If(Len(origColor) > 7, origColor.Substring(1, 2), "ff")
 
                 If colorpicker.ShowDialog() = DialogResult.OK Then
                     DataChanged = True
