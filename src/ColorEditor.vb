@@ -513,8 +513,9 @@ Public Class ColorEditor
         Else
             ' Collection keys compare without regard to case, so "@color/White" also finds "white"
             ' here.
-            If stdColors.Contains(Replace(Replace(key, "@android:color/", ""), "@color/", "")) Then
-                Return stdColors.Item(Replace(Replace(key, "@android:color/", ""), "@color/", "")).ToString
+            Dim paletteName As String = Replace(Replace(key, "@android:color/", ""), "@color/", "")
+            If stdColors.Contains(paletteName) Then
+                Return stdColors.Item(paletteName).ToString
             Else
                 Return stdColors.Item("transparent")
             End If
